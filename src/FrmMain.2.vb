@@ -210,7 +210,7 @@ Partial Public Class FrmMain
 
             GetAllZWaveDevices()
 
-            ' The thread only hands ReloadView to the UI thread through Invoke. ReloadView
+            ' The thread only hands ReloadView to the UI thread through BeginInvoke. ReloadView
             ' therefore runs when the UI thread next processes messages, not inline here, and the
             ' thread blocks until it has finished.
             Dim reloader As New Threading.Thread(AddressOf ReloadThreadProc)
@@ -224,7 +224,7 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub ReloadThreadProc()
-        Me.Invoke(New ReloadThreadDelegate(AddressOf ReloadView))
+        Me.EndInvoke(Me.BeginInvoke(New ReloadThreadDelegate(AddressOf ReloadView)))
     End Sub
 
 

@@ -309,7 +309,7 @@ Partial Public Class FrmMain
         ExitApp()
     End Sub
 
-    Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
         ExitApp()
     End Sub
 
@@ -340,7 +340,7 @@ Partial Public Class FrmMain
         ReloadView()
     End Sub
 
-    Private Sub FilterToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub FilterToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FilterToolStripMenuItem.Click
         Dim F As New FrmFilter
         F.TxtNodeCount.Text = FilterConnectionCount.ToString
         F.ChkNeigborFilter.Checked = FilterConnectionCountEnabled

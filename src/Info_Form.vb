@@ -28,7 +28,7 @@ Public Class FrmOptions
 
         Dim wc As New WebClient
 
-        json = wc.DownloadString("https://find.homeseer.com/findhomeseer/iplist.aspx?json=true")
+        json = wc.DownloadString(My.Settings.SystemsListUrl)
 
         ' An empty response skips parsing and leaves the host list empty.
         If json <> "" Then

@@ -163,6 +163,8 @@ Public Class clsRegister
             Catch ex As Exception
 
             End Try
+            ' Saved at once, so the trial counts its days from the first start.
+            SaveLicenses()
 
         End If
     End Sub
@@ -205,7 +207,7 @@ Public Class clsRegister
 
             data = "ZSeerver=" & "0.0.0.0" & "&LicenseID=" & UrlEncode(klic) & "&CustomerPW=" & UrlEncode(kpw) & "&Version=" & UrlEncode(plugver) & "&HS3ID=" & UrlEncode(licName)
             data = data & "&UpgradeLicenseID=" & UrlEncode(upgradelic) & "&UpgradePassword=" & UrlEncode(upgradepass)
-            response = wr.URLAction("https://register.homeseer.com/reg/checklicense.asp", "POST", data, "", True)
+            response = wr.URLAction(My.Settings.RegisterUrl, "POST", data, "", True)
 
             If (response Is Nothing) Then
                 LastErrorString = "Server returned nothing"

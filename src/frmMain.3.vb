@@ -445,6 +445,7 @@ Partial Public Class FrmMain
 
                     cm.MenuItems.Add("Test Node", AddressOf PopupTestNode)
                     cm.MenuItems.Add("Full Optimize Node", AddressOf PopupOptimizeNode)
+                    cm.MenuItems.Add("Add Return Routes", AddressOf PopupAddReturnRoutes)
                     Dim mi As MenuItem = cm.MenuItems.Add("Exclude from Test All and Full Optimize All", AddressOf PopupExcludeNode)
                     If lb.ExcludedFromTesting Then
                         mi.Checked = True
