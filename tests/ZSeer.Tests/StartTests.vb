@@ -1,0 +1,79 @@
+Public Class StartTests
+    <Fact>
+    Sub StartShowsTheTrialNetwork()
+        OnUi(Sub()
+                 Dim f = MainWindow()
+                 Assert.Contains(Seen, Function(s) s.Contains("running as a trial with 30 days left"))
+                 Assert.Equal({1, 2, 3, 7, 14}, Tiles(f).Select(Function(t) t.NodeID).OrderBy(Function(i) i).ToArray)
+                 Assert.True(Tile(f, 1).IsController)
+                 Assert.Equal("9.6K", Tile(f, 14).SpeedLabel.Text)
+                 Assert.Equal("100K", Tile(f, 2).SpeedLabel.Text)
+                 Assert.Equal(4, Tile(f, 3).NumberOfNeighbors)
+                 Assert.Equal(Color.LightPink, Tile(f, 7).BackColor)
+                 Assert.Contains("Trial version only analyzes up to 4 nodes.", LogText())
+             End Sub)
+    End Sub
+
+    <Fact>
+    Sub UpdateNowReadsTheNetworkAgain()
+        OnUi(Sub()
+                 Dim f = MainWindow()
+                 Dim log = HsLog(Sub() f.UpdateNowToolStripMenuItem.PerformClick())
+                 Assert.Contains("Getting neighbor info for device Garage Door Opener Node #: 14", LogText().Substring(LogText().LastIndexOf("Getting neighbor info for controller")))
+                 Assert.Equal(5, Tiles(f).Count)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Sub ExitResumesPolling()
+        Dim out = RunProgram(Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString),
+            "sleep 8; xdotool key Return; sleep 6; w=$(xdotool search --name '^Z-Seer\+$' | head -1); xdotool mousemove --window $w 25 12 click 1; sleep 1; xdotool key Up Return")
+        Assert.StartsWith("exited", out)
+        Assert.Contains("Z-Wave polling suspended", out)
+        Assert.Contains("Z-Wave polling resumed", out)
+    End Sub
+
+    <Fact>
+    Sub NeighborBitmapHelpersReadNodesPastEight()
+        OnUi(Sub()
+                 Dim f = MainWindow()
+                 Assert.Equal("1,2,12,14", Internal(f, "GetNeighborList", 3))
+                 Assert.Equal(4, Internal(f, "GetNeighborCount", 3))
+                 Assert.True(Internal(f, "IsANeighbor", 3, 14))
+                 Assert.False(Internal(f, "IsANeighbor", 3, 13))
+                 Dim bits(30) As Byte
+                 Dim args As Object() = {10, bits}
+                 GetType(FrmMain).GetMethod("SetNeigborBit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, args)
+                 Assert.Equal(2, CType(args(1), Byte())(1))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Sub TrialKeepsItsStartDateAcrossStartsAndEnds()
+        OnUi(Sub()
+                 Dim store = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "ZSeer", "licenses.bin")
+                 Dim kept As Byte() = If(File.Exists(store), File.ReadAllBytes(store), Nothing)
+                 Dim restart = Sub() GetType(clsRegister).GetField("allLicenses", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+                 Dim age = Sub(days As Integer)
+                               Dim lic As clsRegister.license = Internal(GetType(clsRegister), "GetLicense", "ZSeer3")
+                               lic.dateCreated = Now.AddDays(-days)
+                               Internal(GetType(clsRegister), "SaveLicenses")
+                               restart()
+                           End Sub
+                 Try
+                     File.Delete(store)
+                     restart()
+                     Assert.Equal(REGISTRATION_MODES.REG_TRIAL, clsRegister.GetRegistrationStatus("ZSeer3"))
+                     Assert.True(File.Exists(store))
+                     age(10)
+                     Assert.Equal(20, clsRegister.DaysLeftOnTrial("ZSeer3"))
+                     Assert.Equal(REGISTRATION_MODES.REG_TRIAL, clsRegister.GetRegistrationStatus("ZSeer3"))
+                     age(31)
+                     Assert.Equal(REGISTRATION_MODES.REG_UNREG, clsRegister.GetRegistrationStatus("ZSeer3"))
+                 Finally
+                     If kept IsNot Nothing Then File.WriteAllBytes(store, kept)
+                     restart()
+                 End Try
+             End Sub)
+    End Sub
+End Class
