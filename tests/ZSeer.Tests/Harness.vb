@@ -55,7 +55,9 @@ Module Harness
             Dim field = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             Seen.Add(f.Text & ": " & If(field Is Nothing, "", CStr(field.GetValue(f))))
             If Answers.Count > 0 Then
-                Answers.Dequeue()(f)
+                ' Run after this tick, so that a box the answer opens gets a tick of its own.
+                Dim answer = Answers.Dequeue()
+                f.BeginInvoke(Sub() answer(f))
             Else
                 f.DialogResult = DialogResult.OK
             End If
@@ -159,20 +161,17 @@ Module Harness
     End Function
 
     ''' <summary>
-    ''' Runs the program as a user starts it, with its data under dataDir, while a user script
-    ''' (xdotool) works its windows; returns what the script and the program wrote.
+    ''' Runs the program as a user starts it, on a display of its own and with its data under dataDir,
+    ''' while a user script (xdotool) works its windows; returns what both wrote, and "exit N" at the
+    ''' end (124 when the program was still running after a minute).
     ''' </summary>
     Function RunProgram(ByVal dataDir As String, ByVal script As String) As String
-        Dim exe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ZSeer.exe")
-        Dim psi As New Diagnostics.ProcessStartInfo("mono", """" & exe & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim psi As New Diagnostics.ProcessStartInfo("xvfb-run", "-a bash -c 'timeout 60 mono ""$ZSEER"" & " & script & "; wait %1; echo exit $?'") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        psi.EnvironmentVariables("ZSEER") = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ZSeer.exe")
         psi.EnvironmentVariables("XDG_DATA_HOME") = dataDir
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        Dim user As New Diagnostics.ProcessStartInfo("bash", "-c """ & script & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using p = Diagnostics.Process.Start(psi), u = Diagnostics.Process.Start(user)
-            Dim out = p.StandardOutput.ReadToEndAsync
-            Dim exited = p.WaitForExit(60000)
-            If Not exited Then p.Kill()
-            Return If(exited, "exited", "still running") & vbLf & u.StandardOutput.ReadToEnd & out.Result
+        Using p = Diagnostics.Process.Start(psi)
+            Return p.StandardOutput.ReadToEnd
         End Using
     End Function
 End Module

@@ -27,8 +27,8 @@ Public Class StartTests
     <Fact>
     Sub ExitResumesPolling()
         Dim out = RunProgram(Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString),
-            "sleep 8; xdotool key Return; sleep 6; w=$(xdotool search --name '^Z-Seer\+$' | head -1); xdotool mousemove --window $w 25 12 click 1; sleep 1; xdotool key Up Return")
-        Assert.StartsWith("exited", out)
+            "xdotool search --sync --name ^ZSeer$ windowfocus --sync key Return; sleep 6; xdotool search --name ^Z-Seer.$ windowfocus --sync mousemove --window %1 25 12 click 1 sleep 1 key Up Return")
+        Assert.Contains("exit 0", out)
         Assert.Contains("Z-Wave polling suspended", out)
         Assert.Contains("Z-Wave polling resumed", out)
     End Sub
