@@ -53,6 +53,6 @@ Public Class FrmLicense
 
     Private Sub ButHelp_Click(sender As Object, e As EventArgs) Handles ButHelp.Click
         ' Opens the purchase page in the default browser.
-        Process.Start("http://shop.vendor.example/collections/home-control-software")
+        OpenWithDesktop("http://shop.vendor.example/collections/home-control-software")
     End Sub
 End Class

@@ -71,6 +71,18 @@ Module Globals
     End Function
 
     Sub LaunchHelp()
-        Process.Start("http://help.vendor.example/zseer")
+        OpenWithDesktop("http://help.vendor.example/zseer")
+    End Sub
+
+    ''' <summary>
+    ''' Opens a page or a file with the desktop's program for it. Mono cannot do this through the
+    ''' shell on Linux, so there the desktop's opener is started by name.
+    ''' </summary>
+    Sub OpenWithDesktop(ByVal target As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", """" & target.Replace("\", "/") & """")
+        Else
+            Process.Start(target)
+        End If
     End Sub
 End Module

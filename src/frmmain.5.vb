@@ -424,7 +424,7 @@ tryagain:
 
             My.Computer.FileSystem.WriteAllText(fname, rtemp, False)
             ' Opens the .htm file with whatever program the system associates with that type.
-            System.Diagnostics.Process.Start(fname)
+            OpenWithDesktop(fname)
 
         Catch ex As Exception
             MsgBox("Error generating report: " & ex.Message)
