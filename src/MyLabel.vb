@@ -16,11 +16,11 @@ Public Class MyLabel
 
     Public NameTextLabel As New Label With {.Location = New Point(34, 2), .Size = New Size(122, 15)}
     Public LocationTextLabel As New Label With {.Location = New Point(34, 17), .Size = New Size(122, 15)}
-    Public SpeedLabel As New Label With {.Location = New Point(2, 32), .Size = New Size(36, 15)}
+    Public SpeedLabel As New Label With {.Location = New Point(2, 32), .Size = New Size(34, 15)}
     Private NodeNumberLabel As New Label With {.Location = New Point(2, 2), .Size = New Size(32, 15), .Font = New Font(SystemFonts.DefaultFont, FontStyle.Bold)}
-    Private LevelLabel As New Label With {.Location = New Point(38, 32), .Size = New Size(62, 15)}
-    Private CmdTestLabel As New Label With {.Location = New Point(100, 32), .Size = New Size(28, 15)}
-    Private RespTestLabel As New Label With {.Location = New Point(128, 32), .Size = New Size(28, 15)}
+    Private LevelLabel As New Label With {.Location = New Point(36, 32), .Size = New Size(56, 15)}
+    Private CmdTestLabel As New Label With {.Location = New Point(92, 32), .Size = New Size(33, 15)}
+    Private RespTestLabel As New Label With {.Location = New Point(125, 32), .Size = New Size(33, 15)}
     Private BatteryImage As New PictureBox With {.Location = New Point(2, 46), .Size = New Size(16, 14), .SizeMode = PictureBoxSizeMode.Zoom}
     Private DirectImage As New PictureBox With {.Location = New Point(20, 46), .Size = New Size(16, 14), .SizeMode = PictureBoxSizeMode.Zoom}
     Private NeighborMark As New Label With {.Location = New Point(38, 46), .Size = New Size(60, 14), .Text = "Neighbor", .ForeColor = Color.White, .BackColor = Color.SeaGreen, .Visible = False}
