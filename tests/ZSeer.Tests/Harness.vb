@@ -121,7 +121,9 @@ Module Harness
     ''' </summary>
     Sub PickFromTileMenu(ByVal t As MyLabel, ByVal k As Integer)
         Cursor.Position = t.PointToScreen(New Point(40, 30))
-        Diagnostics.Process.Start("bash", "-c ""sleep 1.5; xdotool mousemove_relative 20 " & (12 + 19 * k) & " click 1""")
+        ' Escape afterwards closes the menu if the click came before it was up, so the test fails
+        ' instead of waiting for ever.
+        Diagnostics.Process.Start("bash", "-c ""sleep 2; xdotool mousemove_relative 20 " & (12 + 19 * k) & " click 1; sleep 4; xdotool key Escape""")
         Click(t, MouseButtons.Right)
         Pump(300)
     End Sub
@@ -170,7 +172,7 @@ Module Harness
     ''' end (124 when the program was still running after a minute).
     ''' </summary>
     Function RunProgram(ByVal dataDir As String, ByVal script As String) As String
-        Dim psi As New Diagnostics.ProcessStartInfo("xvfb-run", "-a bash -c 'timeout 60 mono ""$ZSEER"" & " & script & "; wait %1; echo exit $?'") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim psi As New Diagnostics.ProcessStartInfo("xvfb-run", "-a bash -c 'timeout 60 mono ""$ZSEER"" & pid=$!; " & script & "; wait $pid; echo exit $?'") With {.UseShellExecute = False, .RedirectStandardOutput = True}
         psi.EnvironmentVariables("ZSEER") = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ZSeer.exe")
         psi.EnvironmentVariables("XDG_DATA_HOME") = dataDir
         psi.EnvironmentVariables("MONO_IOMAP") = "all"

@@ -72,7 +72,7 @@ Public Class OptionsLicenseTests
         Dim key = clsRegister.s1 & clsRegister.s2 & clsRegister.s3 & clsRegister.s4 & clsRegister.s5 & clsRegister.s6 & clsRegister.s7 & clsRegister.s8 & clsRegister.s9
         File.WriteAllText(Path.Combine(data, "ZSeer", "licenses.bin"), CryptoAPI.EncryptData(text, key, "", ""))
         Dim out = RunProgram(data, "xdotool search --sync --name ^License$ windowfocus --sync && echo licence dialog && sleep 1 && xdotool key Tab space")
-        Assert.Contains("exit 0", out)
+        Assert.True(out.Contains("exit 0"), out)
         Assert.Contains("licence dialog", out)
         Assert.DoesNotContain("polling", out)
     End Sub

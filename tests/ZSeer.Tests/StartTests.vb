@@ -27,8 +27,8 @@ Public Class StartTests
     <Fact>
     Sub ExitResumesPolling()
         Dim out = RunProgram(Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString),
-            "xdotool search --sync --name ^ZSeer$ windowfocus --sync key Return; sleep 6; xdotool search --name ^Z-Seer.$ windowfocus --sync mousemove --window %1 25 12 click 1 sleep 1 key Up Return")
-        Assert.Contains("exit 0", out)
+            "xdotool search --sync --name ^ZSeer$ >/dev/null; while xdotool search --name ^ZSeer$ windowfocus --sync sleep 0.5 key Return; do sleep 1; done; sleep 8; xdotool search --name ^Z-Seer.$ windowfocus --sync mousemove --window %1 25 12 click 1 sleep 1 mousemove --window %1 60 132 click 1")
+        Assert.True(out.Contains("exit 0"), out)
         Assert.Contains("Z-Wave polling suspended", out)
         Assert.Contains("Z-Wave polling resumed", out)
     End Sub
