@@ -122,10 +122,13 @@ Module Harness
     Sub PickFromTileMenu(ByVal t As MyLabel, ByVal k As Integer)
         Cursor.Position = t.PointToScreen(New Point(40, 30))
         ' Escape afterwards closes the menu if the click came before it was up, so the test fails
-        ' instead of waiting for ever.
-        Diagnostics.Process.Start("bash", "-c ""sleep 2; xdotool mousemove_relative 20 " & (12 + 19 * k) & " click 1; sleep 4; xdotool key Escape""")
-        Click(t, MouseButtons.Right)
-        Pump(300)
+        ' instead of waiting for ever; once the menu has closed, the script is stopped, so that no
+        ' late Escape reaches a window of a later step.
+        Using script = Diagnostics.Process.Start("bash", "-c ""sleep 2; xdotool mousemove_relative 20 " & (12 + 19 * k) & " click 1; sleep 20; xdotool key Escape""")
+            Click(t, MouseButtons.Right)
+            Pump(300)
+            If Not script.HasExited Then script.Kill()
+        End Using
     End Sub
 
     ''' <summary>Drags a tile by dx, dy with the left button.</summary>
