@@ -292,12 +292,13 @@ Partial Public Class FrmMain
                 If LoadedLocations = False Then
                     Dim saved_left As Integer
                     Dim saved_top As Integer
-                    If GetPos(lb_controller.NodeID, saved_left, saved_top, lb.ExcludedFromTesting) Then
+                    If GetPos(lb_controller.NodeID, saved_left, saved_top, lb_controller.ExcludedFromTesting) Then
                         lb_controller.Left = saved_left
                         lb_controller.Top = saved_top + ScrollOffset
                     Else
                         lb_controller.Left = PosLeft
                         lb_controller.Top = PosTop + ScrollOffset
+                        PosLeft += LABEL_WIDTH + 8
                     End If
 
                     If Me.Controls.Contains(lb_controller) = False Then

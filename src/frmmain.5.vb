@@ -630,7 +630,7 @@ tryagain:
             If Me.LoadLayoutToolStripMenuItem.DropDownItems IsNot Nothing AndAlso Me.LoadLayoutToolStripMenuItem.DropDownItems.Count > 0 Then
                 For Each item As ToolStripItem In Me.LoadLayoutToolStripMenuItem.DropDownItems
                     If item.Text.ToLower = ActiveLayout.ToLower Then
-
+                        Exit Sub
                     End If
                 Next
             End If

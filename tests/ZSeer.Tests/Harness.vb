@@ -83,13 +83,6 @@ Module Harness
     Function MainWindow() As FrmMain
         Dim f As FrmMain = Z_Seer.My.MyProject.Forms.FrmMain
         If Not f.Visible Then
-            ' Under Mono, the test host's settings provider does not read the program's config file,
-            ' so an Upgrade, or a Save before a setting is first read, would blank the settings that
-            ' the program's own start keeps: every setting is read once here, and Upgrade is skipped.
-            For Each p As Configuration.SettingsProperty In Z_Seer.My.MySettings.Default.Properties
-                Dim v = Z_Seer.My.MySettings.Default(p.Name)
-            Next
-            Z_Seer.My.MySettings.Default.UpgradeRequired = False
             f.Show()
             Assert.True(PumpUntil(Function() f.ButOptimize.Enabled AndAlso Tiles(f).Count > 0))
         End If

@@ -81,11 +81,18 @@ Public Class NodeActionTests
                      PickFromTileMenu(Tile(f, 3), 4)
                      Assert.False(Tile(f, 3).ExcludedFromTesting)
                      PickFromTileMenu(Tile(f, 3), 4)
+                     PickFromTileMenu(Tile(f, 7), 4)
+                     Z_Seer.Globals.ActiveLayout = "exclusions"
+                     f.SaveToolStripMenuItem.PerformClick()
                      Dim log = HsLog(Sub() f.ButOptimize.PerformClick())
                      Assert.DoesNotContain("requested for node 3", log)
                      Assert.Contains("requested for node 2", log)
+                     Assert.True(Tile(f, 3).ExcludedFromTesting)
+                     Assert.True(Tile(f, 7).ExcludedFromTesting)
                  Finally
+                     Z_Seer.Globals.ActiveLayout = "default"
                      If Tile(f, 3).ExcludedFromTesting Then PickFromTileMenu(Tile(f, 3), 4)
+                     If Tile(f, 7).ExcludedFromTesting Then PickFromTileMenu(Tile(f, 7), 4)
                  End Try
              End Sub)
     End Sub

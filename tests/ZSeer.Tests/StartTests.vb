@@ -34,6 +34,20 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Sub ALayoutSavedInOneRunIsActiveInTheNext()
+        Dim data = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString)
+        Const start = "xdotool search --sync --name ^ZSeer$ >/dev/null; while xdotool search --name ^ZSeer$ windowfocus --sync sleep 0.5 key Return; do sleep 1; done; sleep 8; "
+        Const quit = "xdotool search --name ^Z-Seer windowfocus --sync mousemove --window %1 25 12 click 1 sleep 1 mousemove --window %1 60 133 click 1"
+        Dim first = RunProgram(data, start & "xdotool search --name ^Z-Seer.$ windowfocus --sync mousemove --window %1 25 12 click 1 sleep 1 mousemove --window %1 60 60 click 1; " &
+            "xdotool search --sync --name ^FrmSaveAs$ windowfocus --sync type Upstairs; xdotool search --name ^FrmSaveAs$ mousemove --window %1 306 145 click 1; sleep 2; " & quit)
+        Assert.True(first.Contains("exit 0"), first)
+        Dim second = RunProgram(data, start & "xdotool search --name ^Z-Seer..Upstairs$ >/dev/null && echo title kept; " & quit)
+        Assert.True(second.Contains("title kept"), second)
+        Dim config = File.ReadAllText(Directory.GetFiles(Path.Combine(data, "ZSeer"), "user.config", SearchOption.AllDirectories).Single)
+        Assert.Contains("<value>localhost</value>", config)
+    End Sub
+
+    <Fact>
     Sub NeighborBitmapHelpersReadNodesPastEight()
         OnUi(Sub()
                  Dim f = MainWindow()

@@ -6,7 +6,9 @@ Public Class ViewTests
                  Drag(Tile(f, 2), 30, 200)
                  Dim saved = Tile(f, 2).Location
                  f.SaveToolStripMenuItem.PerformClick()
+                 Z_Seer.My.MySettings.Default.Reload()
                  Assert.Contains("2," & saved.X & "," & saved.Y & ":", Z_Seer.My.MySettings.Default.Layouts)
+                 Assert.Equal("localhost", Z_Seer.My.MySettings.Default.Host)
                  f.ReformatNodesToolStripMenuItem.PerformClick()
                  Assert.NotEqual(saved, Tile(f, 2).Location)
                  f.UpdateNowToolStripMenuItem.PerformClick()
@@ -25,6 +27,12 @@ Public Class ViewTests
                  f.SaveLayoutAsToolStripMenuItem.PerformClick()
                  Try
                      Assert.Equal("Z-Seer+ Upstairs", f.Text)
+                     Answers.Enqueue(Sub(d)
+                                         DirectCast(d, FrmSaveAs).TxtName.Text = "Upstairs"
+                                         DirectCast(d, FrmSaveAs).OK_Button.PerformClick()
+                                     End Sub)
+                     f.SaveLayoutAsToolStripMenuItem.PerformClick()
+                     Assert.Single(f.LoadLayoutToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem), Function(i) i.Text = "Upstairs")
                      Dim saved = Tile(f, 3).Location
                      Drag(Tile(f, 3), 0, 150)
                      Assert.NotEqual(saved, Tile(f, 3).Location)
@@ -68,11 +76,14 @@ Public Class ViewTests
         OnUi(Sub()
                  Dim f = MainWindow()
                  Try
+                     Z_Seer.Globals.ActiveLayout = "unsaved"
                      ApplyFilter(f, True, k, count, False)
                      Assert.Equal(shown, Tiles(f).Select(Function(t) t.NodeID).OrderBy(Function(i) i).ToArray)
                      Assert.EndsWith(message, f.LblFilterMessage.Text)
+                     Assert.DoesNotContain(Tiles(f), Function(a) Tiles(f).Any(Function(b) b IsNot a AndAlso a.Bounds.IntersectsWith(b.Bounds)))
                  Finally
                      ApplyFilter(f, False, 0, 0, False)
+                     Z_Seer.Globals.ActiveLayout = "default"
                  End Try
                  Assert.Equal("No filter applied", f.LblFilterMessage.Text)
                  Assert.Equal(5, Tiles(f).Count)
