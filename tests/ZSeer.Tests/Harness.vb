@@ -165,10 +165,11 @@ Module Harness
     ''' <summary>
     ''' Runs the program as a user starts it, on a display of its own and with its data under dataDir,
     ''' while a user script (xdotool) works its windows; returns what both wrote, and "exit N" at the
-    ''' end (124 when the program was still running after a minute).
+    ''' end (124 when the program was still running after a minute); a script still waiting after 100
+    ''' seconds is stopped.
     ''' </summary>
     Function RunProgram(ByVal dataDir As String, ByVal script As String) As String
-        Dim psi As New Diagnostics.ProcessStartInfo("xvfb-run", "-a bash -c 'timeout 60 mono ""$ZSEER"" & pid=$!; " & script & "; wait $pid; echo exit $?'") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim psi As New Diagnostics.ProcessStartInfo("xvfb-run", "-a timeout 100 bash -c 'timeout 60 mono ""$ZSEER"" & pid=$!; " & script & "; wait $pid; echo exit $?'") With {.UseShellExecute = False, .RedirectStandardOutput = True}
         psi.EnvironmentVariables("ZSEER") = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ZSeer.exe")
         psi.EnvironmentVariables("XDG_DATA_HOME") = dataDir
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
