@@ -24,10 +24,17 @@ Public Class StartTests
              End Sub)
     End Sub
 
+    ''' <summary>Answers the trial box and waits until the network is shown.</summary>
+    Private Const StartScript = "xdotool search --sync --name ^ZSeer$ >/dev/null; while xdotool search --name ^ZSeer$ windowfocus --sync sleep 0.5 key Return; do sleep 1; done; sleep 8; "
+
+    ''' <summary>Clicks the File menu item at height y in the main window.</summary>
+    Private Shared Function FileMenuScript(ByVal y As Integer) As String
+        Return "xdotool search --name ^Z-Seer windowfocus --sync mousemove --window %1 25 12 click 1 sleep 1 mousemove --window %1 60 " & y & " click 1"
+    End Function
+
     <Fact>
     Sub ExitResumesPolling()
-        Dim out = RunProgram(Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString),
-            "xdotool search --sync --name ^ZSeer$ >/dev/null; while xdotool search --name ^ZSeer$ windowfocus --sync sleep 0.5 key Return; do sleep 1; done; sleep 8; xdotool search --name ^Z-Seer.$ windowfocus --sync mousemove --window %1 25 12 click 1 sleep 1 mousemove --window %1 60 132 click 1")
+        Dim out = RunProgram(Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString), StartScript & FileMenuScript(132))
         Assert.True(out.Contains("exit 0"), out)
         Assert.Contains("Z-Wave polling suspended", out)
         Assert.Contains("Z-Wave polling resumed", out)
@@ -36,12 +43,10 @@ Public Class StartTests
     <Fact>
     Sub ALayoutSavedInOneRunIsActiveInTheNext()
         Dim data = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString)
-        Const start = "xdotool search --sync --name ^ZSeer$ >/dev/null; while xdotool search --name ^ZSeer$ windowfocus --sync sleep 0.5 key Return; do sleep 1; done; sleep 8; "
-        Const quit = "xdotool search --name ^Z-Seer windowfocus --sync mousemove --window %1 25 12 click 1 sleep 1 mousemove --window %1 60 133 click 1"
-        Dim first = RunProgram(data, start & "xdotool search --name ^Z-Seer.$ windowfocus --sync mousemove --window %1 25 12 click 1 sleep 1 mousemove --window %1 60 60 click 1; " &
-            "xdotool search --sync --name ^FrmSaveAs$ windowfocus --sync type Upstairs; xdotool search --name ^FrmSaveAs$ mousemove --window %1 306 145 click 1; sleep 2; " & quit)
+        Dim first = RunProgram(data, StartScript & FileMenuScript(60) & "; " &
+            "xdotool search --sync --name ^FrmSaveAs$ windowfocus --sync type Upstairs; xdotool search --name ^FrmSaveAs$ mousemove --window %1 306 145 click 1; sleep 2; " & FileMenuScript(132))
         Assert.True(first.Contains("exit 0"), first)
-        Dim second = RunProgram(data, start & "xdotool search --name ^Z-Seer..Upstairs$ >/dev/null && echo title kept; " & quit)
+        Dim second = RunProgram(data, StartScript & "xdotool search --name ^Z-Seer..Upstairs$ >/dev/null && echo title kept; " & FileMenuScript(132))
         Assert.True(second.Contains("title kept"), second)
         Dim config = File.ReadAllText(Directory.GetFiles(Path.Combine(data, "ZSeer"), "user.config", SearchOption.AllDirectories).Single)
         Assert.Contains("<value>localhost</value>", config)
