@@ -173,12 +173,11 @@ Partial Public Class FrmMain
             GetZwaveInterfaces()
             If ZwaveInterfaceList Is Nothing Then
                 MsgBox("Unable to access any Z-Wave interfaces!", MsgBoxStyle.Exclamation)
-
-
+                Exit Sub
             End If
             If ZwaveInterfaceList.List Is Nothing OrElse ZwaveInterfaceList.List.Length = 0 Then
                 MsgBox("No Z-Wave interfaces are configured!", MsgBoxStyle.Exclamation)
-
+                Exit Sub
             End If
             ' The interface flagged IsMain wins. Otherwise the first one in the list is used.
             For Each zw_interface As ZwaveInterface In ZwaveInterfaceList.List
@@ -606,6 +605,7 @@ again:
                         Dim p As New Pen(Color.Red, 3)
                         ' A 3 px red frame drawn 2 px outside the label marks the selected node.
                         formGraphics.DrawRectangle(p, label.Left - 2, label.Top - 2, label.Width + 3, label.Height + 3)
+                        p.Dispose()
                         Try
                             formGraphics.Dispose()
                         Catch ex As Exception

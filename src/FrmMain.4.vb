@@ -474,6 +474,7 @@ Partial Public Class FrmMain
                             For Each n In Globals.NodeInfo.Nodes
                                 If n.NodeID = dev.NodeID Then Exit For
                             Next
+                            If n IsNot Nothing AndAlso n.NodeID <> dev.NodeID Then n = Nothing
                         End If
                         ' Nodes reported as non-listening are skipped, and the test runs when n is
                         ' Nothing.
@@ -608,6 +609,7 @@ Partial Public Class FrmMain
                         For Each n In Globals.NodeInfo.Nodes
                             If n.NodeID = dev_zwave.nodeid Then Exit For
                         Next
+                        If n IsNot Nothing AndAlso n.NodeID <> dev_zwave.nodeid Then n = Nothing
                     End If
                     ' Only nodes listed in NodeInfo as listeners are probed.
                     If n IsNot Nothing AndAlso n.Listener = True Then
@@ -706,9 +708,10 @@ Partial Public Class FrmMain
             myPen.Color = draw_color
             If add_end_arrow Then
                 Dim EndCap As New System.Drawing.Drawing2D.AdjustableArrowCap(5, 5, True)
-                ' The arrow cap stays on the shared pen for later calls, because it is set only
-                ' here.
                 myPen.CustomEndCap = EndCap
+            Else
+                ' The pen is shared, so a line without an arrow clears the cap an earlier call set.
+                myPen.EndCap = System.Drawing.Drawing2D.LineCap.Flat
             End If
             formGraphics.DrawLine(myPen, x, y, dx, dy)
         Catch ex As Exception

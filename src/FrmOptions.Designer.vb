@@ -166,7 +166,7 @@ Partial Class FrmOptions
         Me.AcceptButton = Me.OK_Button
         Me.AutoScaleDimensions = New System.Drawing.SizeF(9.0!, 20.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(644, 275)
+        Me.ClientSize = New System.Drawing.Size(644, 370)
         Me.Controls.Add(Me.TxtPassword)
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.TxtUsername)

@@ -30,6 +30,7 @@ Public Class FrmTest
             End If
 
             ButStart.Enabled = False
+            ResponseTest.Enabled = False
 
             TestCount = 0
             TestCountLost = 0
@@ -58,9 +59,9 @@ Public Class FrmTest
                 End If
 
                 Dim Time As System.TimeSpan = sw.Elapsed
-                ' Milliseconds / 10 is a Double that "00" rounds, so 1 min 5 s 456 ms shows as
-                ' 01:05.46.
-                LblTime.Text = String.Format("{0:00}:{1:00}.{2:00}", Time.Minutes, Time.Seconds, Time.Milliseconds / 10)
+                ' Whole minutes, hours included, and hundredths cut off, so 1 min 5 s 456 ms
+                ' shows as 01:05.45.
+                LblTime.Text = String.Format("{0:00}:{1:00}.{2:00}", Int(Time.TotalMinutes), Time.Seconds, Time.Milliseconds \ 10)
                 ' DoEvents lets the Abort and Done clicks run during the loop; without it Cancel
                 ' never turns True and the form stays frozen until every pass ends.
                 Application.DoEvents()
@@ -74,8 +75,9 @@ Public Class FrmTest
         Catch ex As Exception
             MsgBox("Error testing node: " & ex.Message)
         End Try
-        ' This sits outside the Try so the button comes back after an error too.
+        ' These sit outside the Try so the buttons come back after an error too.
         ButStart.Enabled = True
+        ResponseTest.Enabled = True
     End Sub
 
     Private Sub ButHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -91,6 +93,7 @@ Public Class FrmTest
             End If
 
             ButStart.Enabled = False
+            ResponseTest.Enabled = False
 
             TestCount = 0
             TestCountLost = 0
@@ -116,7 +119,7 @@ Public Class FrmTest
                 End If
 
                 Dim Time As System.TimeSpan = sw.Elapsed
-                LblTime.Text = String.Format("{0:00}:{1:00}.{2:00}", Time.Minutes, Time.Seconds, Time.Milliseconds / 10)
+                LblTime.Text = String.Format("{0:00}:{1:00}.{2:00}", Int(Time.TotalMinutes), Time.Seconds, Time.Milliseconds \ 10)
                 Application.DoEvents()
                 If Cancel Then
                     Exit For
@@ -129,6 +132,7 @@ Public Class FrmTest
             MsgBox("Error testing node: " & ex.Message)
         End Try
         ButStart.Enabled = True
+        ResponseTest.Enabled = True
     End Sub
 
     Private Sub FrmTest_Load(sender As Object, e As EventArgs) Handles MyBase.Load

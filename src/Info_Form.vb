@@ -28,9 +28,12 @@ Public Class FrmOptions
 
         Dim wc As New WebClient
 
-        json = wc.DownloadString(My.Settings.SystemsListUrl)
+        Try
+            json = wc.DownloadString(My.Settings.SystemsListUrl)
+        Catch ex As WebException
+        End Try
 
-        ' An empty response skips parsing and leaves the host list empty.
+        ' A failed download or an empty response skips parsing and leaves the host list empty.
         If json <> "" Then
             systems = jss.Deserialize(Of system_list)(json)
             If Not (systems Is Nothing) Then

@@ -44,13 +44,14 @@ Partial Public Class FrmMain
 
             If NodeInfo IsNot Nothing Then
                 If NodeInfo.Nodes IsNot Nothing Then
-                    ' On a match the loop exits with n set to that node. Speed, beaming and route
-                    ' details below read from n.
+                    ' On a match the loop exits with n set to that node; without one n is cleared.
+                    ' Speed, beaming and route details below read from n.
                     For Each n In NodeInfo.Nodes
                         If n.NodeID = nodeid Then
                             Exit For
                         End If
                     Next
+                    If n IsNot Nothing AndAlso n.NodeID <> nodeid Then n = Nothing
                 End If
             End If
 
@@ -287,9 +288,9 @@ Partial Public Class FrmMain
             PosLeft += LABEL_WIDTH + 8
 
             If DoRestoreLayout Then
-                ' In restore mode the controller is placed once, during the first pass through the
-                ' loop.
-                If LoadedLocations = False Then
+                ' In restore mode the controller tile, when there is one, is placed once, during
+                ' the first pass through the loop.
+                If LoadedLocations = False AndAlso lb_controller IsNot Nothing Then
                     Dim saved_left As Integer
                     Dim saved_top As Integer
                     If GetPos(lb_controller.NodeID, saved_left, saved_top, lb_controller.ExcludedFromTesting) Then
@@ -500,22 +501,22 @@ Partial Public Class FrmMain
         If des_top > src_top + src_height Then
 
             If des_left + des_width < src_left Then
-                DrawLine(src_left + src_width / 2, src_top + src_height / 2, des_left + des_width, des_top + des_height / 2, draw_color, 2, True)
+                DrawLine(src_left + src_width / 2, src_top + src_height / 2, des_left + des_width, des_top + des_height / 2, draw_color, pen_width, True)
             ElseIf des_left > src_left + src_width Then
-                DrawLine(src_left + src_width / 2, src_top + src_height / 2, des_left, des_top + des_height / 2, draw_color, 2, True)
+                DrawLine(src_left + src_width / 2, src_top + src_height / 2, des_left, des_top + des_height / 2, draw_color, pen_width, True)
             Else
 
-                DrawLine(src_left + src_width / 2, src_top + src_height / 2, des_left + des_width / 2, des_top, draw_color, 2, True)
+                DrawLine(src_left + src_width / 2, src_top + src_height / 2, des_left + des_width / 2, des_top, draw_color, pen_width, True)
             End If
 
         Else
             If des_left + des_width < src_left Then
 
-                DrawLine(src_left + src_width / 2, src_top + src_height / 2, des_left + des_width, des_top + des_height / 2, draw_color, 2, True)
+                DrawLine(src_left + src_width / 2, src_top + src_height / 2, des_left + des_width, des_top + des_height / 2, draw_color, pen_width, True)
             ElseIf des_left > src_left + src_width Then
-                DrawLine(src_left + src_width / 2, src_top + src_height / 2, des_left, des_top + des_height / 2, draw_color, 2, True)
+                DrawLine(src_left + src_width / 2, src_top + src_height / 2, des_left, des_top + des_height / 2, draw_color, pen_width, True)
             Else
-                DrawLine(src_left + src_width / 2, src_top + src_height / 2, des_left + des_width / 2, des_top + des_height, draw_color, 2, True)
+                DrawLine(src_left + src_width / 2, src_top + src_height / 2, des_left + des_width / 2, des_top + des_height, draw_color, pen_width, True)
             End If
 
         End If

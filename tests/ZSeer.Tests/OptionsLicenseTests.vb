@@ -11,9 +11,11 @@ Public Class OptionsLicenseTests
                      Dim f = MainWindow()
                      Dim offered As String() = Nothing
                      Dim chosen As String = ""
+                     Dim credentialsShown As Boolean
                      Answers.Enqueue(Sub(d)
                                          Dim o = DirectCast(d, FrmOptions)
                                          offered = o.CmbHosts.Items.Cast(Of String).ToArray
+                                         credentialsShown = o.ClientRectangle.Contains(o.TxtUsername.Bounds) AndAlso o.ClientRectangle.Contains(o.TxtPassword.Bounds)
                                          o.TxtHost.Text = ""
                                          o.CmbHosts.SelectedIndex = 0
                                          chosen = o.TxtHost.Text
@@ -30,6 +32,7 @@ Public Class OptionsLicenseTests
                      f.OptionsToolStripMenuItem.PerformClick()
                      Assert.True(PumpUntil(Function() f.ButOptimize.Enabled AndAlso Tiles(f).Count = 5))
                      Assert.Equal({"localhost (HS-STANDIN)"}, offered)
+                     Assert.True(credentialsShown)
                      Assert.Equal("localhost", chosen)
                      Assert.Contains("Unable to connect", Seen(before + 1))
                      Assert.Equal("zwave", Z_Seer.My.MySettings.Default.Password)
@@ -38,6 +41,16 @@ Public Class OptionsLicenseTests
         Finally
             web.Stop()
         End Try
+        ' Without the systems list the dialog still opens, with no systems to offer.
+        OnUi(Sub()
+                 Dim offered = -1
+                 Answers.Enqueue(Sub(d)
+                                     offered = DirectCast(d, FrmOptions).CmbHosts.Items.Count
+                                     DirectCast(d, FrmOptions).ButCancel.PerformClick()
+                                 End Sub)
+                 MainWindow().OptionsToolStripMenuItem.PerformClick()
+                 Assert.Equal(0, offered)
+             End Sub)
     End Sub
 
     <Fact>

@@ -15,6 +15,27 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Sub ATileWithoutNodeInfoTakesNoOtherNodesSpeed()
+        OnUi(Sub()
+                 Dim f = MainWindow()
+                 Dim nodes = Z_Seer.Globals.NodeInfo.Nodes
+                 Dim placed As SortedList = Internal(f, "AllControls")
+                 Dim shown = Tile(f, 14)
+                 Try
+                     f.Controls.Remove(shown)
+                     placed.Remove("Garage14")
+                     Z_Seer.Globals.NodeInfo.Nodes = nodes.Where(Function(n) n.NodeID <> 14).ToArray
+                     Internal(f, "AddNodeToDisplay", 14, "Garage", "Main Floor", "Door Opener", Color.LightGray, 106, False, True)
+                     Assert.Equal("", DirectCast(placed("Garage14"), MyLabel).SpeedLabel.Text)
+                 Finally
+                     Z_Seer.Globals.NodeInfo.Nodes = nodes
+                     placed("Garage14") = shown
+                     f.Controls.Add(shown)
+                 End Try
+             End Sub)
+    End Sub
+
+    <Fact>
     Sub UpdateNowReadsTheNetworkAgain()
         OnUi(Sub()
                  Dim f = MainWindow()

@@ -91,6 +91,23 @@ Public Class ViewTests
     End Sub
 
     <Fact>
+    Sub FilterWithNoControllerTilePlacesEveryOtherTile()
+        OnUi(Sub()
+                 Dim f = MainWindow()
+                 Dim before = Seen.Count
+                 Try
+                     GetType(FrmMain).GetField("lb_controller", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, Nothing)
+                     ApplyFilter(f, True, 1, 3, False)
+                     Assert.Equal({7, 14}, Tiles(f).Select(Function(t) t.NodeID).OrderBy(Function(i) i).ToArray)
+                     Assert.DoesNotContain(Seen.Skip(before), Function(s) s.Contains("Error"))
+                 Finally
+                     ApplyFilter(f, False, 0, 0, False)
+                 End Try
+                 Assert.True(Tile(f, 1).IsController)
+             End Sub)
+    End Sub
+
+    <Fact>
     Sub GoodNodeFilterLeavesNodesThatLostPackets()
         OnUi(Sub()
                  Dim f = MainWindow()
