@@ -15,7 +15,7 @@ Partial Public Class FrmMain
 
     Private Const MAX_NODES As Integer = 232 'the maximum number of nodes allowed by Z-Wave
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Dim frm As New FrmSplash
             ' Take note of the current time
@@ -119,7 +119,7 @@ Partial Public Class FrmMain
 
 
             Me.Refresh()
-            ' Any click on the form background repaints it. Form1_Paint then either redraws the
+            ' Any click on the form background repaints it. FrmMain_Paint then either redraws the
             ' selected command route or clears the node details.
             AddHandler Me.MouseDown, New MouseEventHandler(AddressOf MouseDownProcForm)
 
@@ -232,7 +232,7 @@ Partial Public Class FrmMain
     ''' While a command-route node is selected and the mouse is up, the route is drawn and the
     ''' details are kept. Otherwise the details are cleared.
     ''' </summary>
-    Private Sub Form1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub FrmMain_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         If DrawCommandRouteNodeID <> 0 And MouseIsDown = False Then
             ShowCommandRoute(DrawCommandRouteNodeID)
             Exit Sub
@@ -275,7 +275,7 @@ Partial Public Class FrmMain
         Resizing = True
     End Sub
 
-    Private Sub Form1_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
+    Private Sub FrmMain_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
         Resizing = False
         ' A finished resize marks the layout as changed.
         LayoutDirty = True
