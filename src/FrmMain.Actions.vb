@@ -13,9 +13,9 @@ Partial Public Class FrmMain
                 .NodeID = RightClickedNode.NodeID,
                 .dvref = RightClickedNode.DVRef
             }
-            ' The first test defaults to POS_LEFT_START, which is 10 packets.
+            ' The first test defaults to 10 packets.
             If LastTestCount = 0 Then
-                LastTestCount = POS_LEFT_START
+                LastTestCount = 10
             End If
             FrmT.TxtCount.Text = LastTestCount
             ' The test form is modeless, so the main form stays usable while it runs.
@@ -695,9 +695,9 @@ Partial Public Class FrmMain
         sw.Start()
         Do
             Application.DoEvents()
-            ' Each spin sleeps POS_LEFT_START (10) ms, so the wait can run over by about that much
-            ' plus the DoEvents time.
-            Thread.Sleep(POS_LEFT_START)
+            ' Each spin sleeps 10 ms, so the wait can run over by about that much plus the DoEvents
+            ' time.
+            Thread.Sleep(10)
         Loop Until sw.ElapsedMilliseconds >= ms
         sw.Stop()
     End Sub

@@ -27,7 +27,7 @@ Partial Public Class FrmMain
         ''' <summary>
         ''' The bitmap helpers always read bytes 0 to 28, so this array must hold at least 29 bytes.
         ''' </summary>
-        Public Neigbors(MISC_SHOW_VALUES - 1) As Byte
+        Public Neigbors(255) As Byte
         Public NodeID As Integer
         Public NeighborCount As Integer
         Public GoodPackets As Integer

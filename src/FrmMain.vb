@@ -76,14 +76,13 @@ Partial Public Class FrmMain
 
   Dim zw As mdlClasses.controller_data
   ''' <summary>
-  ''' Sized from MISC_SHOW_VALUES (256), so the upper bound is 255 and there are 256 slots, one for
-  ''' every value a Byte index can hold. Changing that flag constant resizes this array.
+  ''' The upper bound is 255, so there are 256 slots, one for every value a Byte index can hold.
   ''' </summary>
-  Dim RoutingInfo(MISC_SHOW_VALUES - 1) As NeigborInfo
+  Dim RoutingInfo(255) As NeigborInfo
   ''' <summary>
   ''' Same sizing as RoutingInfo: 256 entries, indexes 0 to 255.
   ''' </summary>
-  Dim DeadNodes(MISC_SHOW_VALUES - 1) As Byte
+  Dim DeadNodes(255) As Byte
   Dim ExcludeFromTestList As String = ""
 
   'Constants
@@ -169,9 +168,6 @@ Partial Public Class FrmMain
   Const MISC_HIDDEN As Integer = 32
   Const MISC_THERM As Integer = 64
   Const MISC_INCLUDE_PF As Integer = 128
-  ''' <summary>
-  ''' Also sizes RoutingInfo and DeadNodes, so changing this value changes their length.
-  ''' </summary>
   Const MISC_SHOW_VALUES As Integer = 256
   Const MISC_AUTO_VC As Integer = 512
   Const MISC_VC_CONFIRM As Integer = 1024
