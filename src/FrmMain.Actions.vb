@@ -292,10 +292,10 @@ Partial Public Class FrmMain
     End Function
 
     Private Sub ResetDefaultsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ResetDefaultsToolStripMenuItem.Click
-        Dim resp As Integer = MsgBox("Are you sure you want to reset to the program defaults?", MsgBoxStyle.OkCancel + vbQuestion, "Reset Defaults")
-        ' 1 is the OK result of MsgBox. Clearing RestoreLayoutDone makes the layout restore run
-        ' again, and LayoutDirty makes exit prompt to save.
-        If resp = 1 Then
+        Dim resp As MsgBoxResult = MsgBox("Are you sure you want to reset to the program defaults?", MsgBoxStyle.OkCancel + vbQuestion, "Reset Defaults")
+        ' Clearing RestoreLayoutDone makes the layout restore run again, and LayoutDirty makes exit
+        ' prompt to save.
+        If resp = MsgBoxResult.Ok Then
             My.Settings.Reset()
             My.Settings.Save()
             RestoreLayoutDone = False
@@ -324,9 +324,8 @@ Partial Public Class FrmMain
         FilterConnectionCountEnabled = False
         FilterHideGoodNodes = False
         If LayoutDirty Then
-            Dim resp As Integer = MsgBox("Layout has not been saved, save now?", vbExclamation + vbYesNo, "Save Layout")
-            ' 6 is the Yes result of MsgBox.
-            If resp = 6 Then SaveLayout()
+            Dim resp As MsgBoxResult = MsgBox("Layout has not been saved, save now?", vbExclamation + vbYesNo, "Save Layout")
+            If resp = MsgBoxResult.Yes Then SaveLayout()
         End If
         End
     End Sub

@@ -68,7 +68,7 @@ Partial Public Class FrmMain
                     lb = New MyLabel
                     '------------------new custom code ------------------------
                     lb.Width = LABEL_WIDTH
-                    lb.Height = 64
+                    lb.Height = LABEL_HEIGHT
                     lb.BorderStyle = BorderStyle.FixedSingle
                     lb.Tag = "NODE"
                     lb.NodeID = nodeid
@@ -251,13 +251,12 @@ Partial Public Class FrmMain
 
             ' A new location starts one tile-width further right, leaving a gap. The first tile (H
             ' = 0) never adds the gap.
-            If lb.LocationTextLabel.Text <> location_last And H > 0 Then PosLeft += LABEL_WIDTH + 8
+            If lb.LocationTextLabel.Text <> location_last And H > 0 Then PosLeft += LABEL_WIDTH + LABEL_HORZ_SPACING
 
-            ' Wrap when the next tile plus its 8-pixel gap would pass the form width. 64 + 8 is
-            ' the tile height plus the row gap.
-            If PosLeft + LABEL_WIDTH + 2 * 4 > Me.Width Then
+            ' Wrap when the next tile plus its gap would pass the form width.
+            If PosLeft + LABEL_WIDTH + LABEL_HORZ_SPACING > Me.Width Then
                 PosLeft = POS_LEFT_START
-                PosTop += (64 + 8)
+                PosTop += (LABEL_HEIGHT + LABEL_VERT_SPACING)
             End If
 
 
@@ -285,7 +284,7 @@ Partial Public Class FrmMain
                 Me.Controls.Add(lb)
             End If
 
-            PosLeft += LABEL_WIDTH + 8
+            PosLeft += LABEL_WIDTH + LABEL_HORZ_SPACING
 
             If DoRestoreLayout Then
                 ' In restore mode the controller tile, when there is one, is placed once, during
@@ -299,7 +298,7 @@ Partial Public Class FrmMain
                     Else
                         lb_controller.Left = PosLeft
                         lb_controller.Top = PosTop + ScrollOffset
-                        PosLeft += LABEL_WIDTH + 8
+                        PosLeft += LABEL_WIDTH + LABEL_HORZ_SPACING
                     End If
 
                     If Me.Controls.Contains(lb_controller) = False Then
@@ -314,7 +313,7 @@ Partial Public Class FrmMain
                 ' controller.
                 If H > AllControls.Count / 2 And LoadedLocations = False Then
 
-                    PosTop += (64 + 8)
+                    PosTop += (LABEL_HEIGHT + LABEL_VERT_SPACING)
                     If lb_controller IsNot Nothing Then
                         lb = GetLabelControl(lb_controller.NodeID)
                         If lb Is Nothing Then lb = lb_controller
@@ -331,7 +330,7 @@ Partial Public Class FrmMain
                         End If
 
                         PosLeft = POS_LEFT_START
-                        PosTop += (64 + 8)
+                        PosTop += (LABEL_HEIGHT + LABEL_VERT_SPACING)
                         Continue For
                     End If
                 End If
@@ -353,7 +352,7 @@ Partial Public Class FrmMain
                 If lb Is Nothing Then lb = lb_controller
                 If lb IsNot Nothing Then
                     lb.Left = (Me.Width / 2) - lb.Width / 2
-                    PosTop += (64 + 8)
+                    PosTop += (LABEL_HEIGHT + LABEL_VERT_SPACING)
                     lb.Top = PosTop + ScrollOffset
                     If Me.Controls.Contains(lb) = False Then
                         Me.Controls.Add(lb)
