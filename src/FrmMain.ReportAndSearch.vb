@@ -256,20 +256,20 @@ Partial Public Class FrmMain
                 For i = 1 To MAX_NODES
 
                     If Me.RoutingInfo(i) IsNot Nothing Then
-                        Dim drop As MyLabel = GetLabelControl(i)
-                        If Not drop Is Nothing Then
-                            If drop.IsController = False Then
+                        Dim node_label As MyLabel = GetLabelControl(i)
+                        If Not node_label Is Nothing Then
+                            If node_label.IsController = False Then
 
                                 ' A node label whose device reference no longer resolves is left
                                 ' out of the report.
-                                Dim dev As Scheduler.Classes.DeviceClass = host.GetDeviceByRef(drop.DVRef)
+                                Dim dev As Scheduler.Classes.DeviceClass = host.GetDeviceByRef(node_label.DVRef)
 
                                 If dev IsNot Nothing Then
                                     Dim zdev = Get_ZWave_Device(dev)
                                     Dim neighbor As NeigborInfo = Me.RoutingInfo(i)
                                     If neighbor Is Nothing Then Continue For
 
-                                    temp.Append(Me.GetMFGInfo(drop.NodeID) & vbTab)
+                                    temp.Append(Me.GetMFGInfo(node_label.NodeID) & vbTab)
                                     temp.Append(dev.get_Location2(Nothing) & vbTab)
                                     temp.Append(dev.get_Location(Nothing) & vbTab)
                                     temp.Append(dev.get_Name(Nothing) & vbTab)
@@ -280,8 +280,8 @@ Partial Public Class FrmMain
                                     temp.Append(String.Format("{0:00}.{1:00}", neighbor.TestTimeTS.Seconds, neighbor.TestTimeTS.Milliseconds / 10) & vbTab)
                                     temp.Append(neighbor.GoodPackets.ToString & vbTab)
                                     temp.Append(neighbor.BadPackets.ToString & vbTab)
-                                    temp.Append(Me.GetNeighborCount(drop.NodeID).ToString & vbTab)
-                                    temp.Append(Me.GetNeighborList(drop.NodeID))
+                                    temp.Append(Me.GetNeighborCount(node_label.NodeID).ToString & vbTab)
+                                    temp.Append(Me.GetNeighborList(node_label.NodeID))
                                     temp.Append(vbCrLf)
 
                                 End If
@@ -299,8 +299,8 @@ Partial Public Class FrmMain
                                 temp.Append("N/A" & vbTab)
                                 temp.Append("0" & vbTab)
                                 temp.Append("0" & vbTab)
-                                temp.Append(Me.GetNeighborCount(drop.NodeID).ToString & vbTab)
-                                temp.Append(Me.GetNeighborList(drop.NodeID))
+                                temp.Append(Me.GetNeighborCount(node_label.NodeID).ToString & vbTab)
+                                temp.Append(Me.GetNeighborList(node_label.NodeID))
                                 temp.Append(vbCrLf)
 
                             End If
@@ -324,11 +324,11 @@ Partial Public Class FrmMain
                 For i = 1 To MAX_NODES
 
                     If Me.RoutingInfo(i) IsNot Nothing Then
-                        Dim drop As MyLabel = GetLabelControl(i)
-                        If Not drop Is Nothing Then
-                            If drop.IsController = False Then
+                        Dim node_label As MyLabel = GetLabelControl(i)
+                        If Not node_label Is Nothing Then
+                            If node_label.IsController = False Then
 
-                                Dim dev As Scheduler.Classes.DeviceClass = host.GetDeviceByRef(drop.DVRef)
+                                Dim dev As Scheduler.Classes.DeviceClass = host.GetDeviceByRef(node_label.DVRef)
 
                                 If dev IsNot Nothing Then
                                     Dim zdev = Get_ZWave_Device(dev)
@@ -338,9 +338,9 @@ Partial Public Class FrmMain
                                         ' number makes each key unique when nodes share a
                                         ' location. The keys sort as strings, so "Kitchen12" comes
                                         ' before "Kitchen5".
-                                        list.Add(dev.get_Location(Nothing) & i, Me.GetMFGInfo(drop.NodeID) & vbTab & dev.get_Location2(Nothing) & vbTab & dev.get_Location(Nothing) & vbTab & dev.get_Name(Nothing) & vbTab &
+                                        list.Add(dev.get_Location(Nothing) & i, Me.GetMFGInfo(node_label.NodeID) & vbTab & dev.get_Location2(Nothing) & vbTab & dev.get_Location(Nothing) & vbTab & dev.get_Name(Nothing) & vbTab &
                                                zdev.nodeid.ToString & vbTab & String.Format("{0:00}.{1:00}", neighbor.TestTimeTS.Seconds, neighbor.TestTimeTS.Milliseconds / 10) & vbTab &
-                                                neighbor.GoodPackets.ToString & vbTab & neighbor.BadPackets.ToString & vbTab & Me.GetNeighborCount(drop.NodeID).ToString() & vbTab & Me.GetNeighborList(drop.NodeID))
+                                                neighbor.GoodPackets.ToString & vbTab & neighbor.BadPackets.ToString & vbTab & Me.GetNeighborCount(node_label.NodeID).ToString() & vbTab & Me.GetNeighborList(node_label.NodeID))
 
                                     End If
                                 End If
@@ -370,11 +370,11 @@ Partial Public Class FrmMain
                 For i = 1 To MAX_NODES
 
                     If Me.RoutingInfo(i) IsNot Nothing Then
-                        Dim drop As MyLabel = GetLabelControl(i)
-                        If Not drop Is Nothing Then
-                            If drop.IsController = False Then
+                        Dim node_label As MyLabel = GetLabelControl(i)
+                        If Not node_label Is Nothing Then
+                            If node_label.IsController = False Then
 
-                                Dim dev As Scheduler.Classes.DeviceClass = host.GetDeviceByRef(drop.DVRef)
+                                Dim dev As Scheduler.Classes.DeviceClass = host.GetDeviceByRef(node_label.DVRef)
 
                                 If dev IsNot Nothing Then
                                     Dim zdev = Get_ZWave_Device(dev)
@@ -386,9 +386,9 @@ Partial Public Class FrmMain
 ' Integer keys sort numerically, fastest first.
 tryagain:
                                         Try
-                                            list.Add(neighbor.TestTimeTS.Milliseconds + neighbor.TestTimeTS.Seconds * 1000 + j, Me.GetMFGInfo(drop.NodeID) & vbTab & dev.get_Location2(Nothing) & vbTab & dev.get_Location(Nothing) & vbTab & dev.get_Name(Nothing) & vbTab &
+                                            list.Add(neighbor.TestTimeTS.Milliseconds + neighbor.TestTimeTS.Seconds * 1000 + j, Me.GetMFGInfo(node_label.NodeID) & vbTab & dev.get_Location2(Nothing) & vbTab & dev.get_Location(Nothing) & vbTab & dev.get_Name(Nothing) & vbTab &
                                                    zdev.nodeid.ToString & vbTab & String.Format("{0:00}.{1:00}", neighbor.TestTimeTS.Seconds, neighbor.TestTimeTS.Milliseconds / 10) & vbTab &
-                                                    neighbor.GoodPackets.ToString & vbTab & neighbor.BadPackets.ToString & vbTab & Me.GetNeighborCount(drop.NodeID).ToString() & vbTab & Me.GetNeighborList(drop.NodeID))
+                                                    neighbor.GoodPackets.ToString & vbTab & neighbor.BadPackets.ToString & vbTab & Me.GetNeighborCount(node_label.NodeID).ToString() & vbTab & Me.GetNeighborList(node_label.NodeID))
 
                                         Catch ex As Exception
                                             j += 1

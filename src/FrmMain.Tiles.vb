@@ -531,14 +531,14 @@ Partial Public Class FrmMain
             ' therefore has to be followed by another call to this method.
             formGraphics = Me.CreateGraphics()
 
-            Dim labeld As Boolean
+            Dim node_found As Boolean
             Dim node As Functions.Node
-            ' The loop leaves node at the matching entry, and labeld records whether a match was
-            ' found.
+            ' The loop leaves node at the matching entry, and node_found records whether a match
+            ' was found.
             For Each node In NodeInfo.Nodes
 
                 If node.NodeID = lbd.NodeID Then
-                    labeld = True
+                    node_found = True
                     Exit For
                 End If
             Next
@@ -564,7 +564,7 @@ Partial Public Class FrmMain
             Dim lineColor As Color = Color.Blue
             Dim backColor As Color = lbd.DefaultBackgroundColor
 
-            If labeld Then
+            If node_found Then
 
                 ' A direct route is one segment from the controller. Line and fill colours follow
                 ' the speed named in the route text, and 9.6K uses the same colour for both.
