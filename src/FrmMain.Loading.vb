@@ -246,8 +246,6 @@ Partial Public Class FrmMain
     Private Sub ClearNeighbors()
         Try
             For Each ctrl As Object In Me.Controls
-
-                ctrl.GetType.ToString.ToLower()
                 ' The type is matched by its lower-cased full name, so these loops depend on the
                 ' namespace Z_Seer and the class name MyLabel. If either is renamed, every label
                 ' is silently skipped.
@@ -390,8 +388,6 @@ Partial Public Class FrmMain
 again:
 
             For Each ctrl As Object In Me.Controls
-
-                ctrl.GetType.ToString.ToLower()
                 If ctrl.GetType.ToString().ToLower = "z_seer.mylabel" Then
                     Dim label As MyLabel = ctrl
                     If label.Tag = "NODE" Then
@@ -419,9 +415,6 @@ again:
             End If
             WriteLog("Getting neighbor info for controller")
             neighbor.NodeID = Me.ControllerNodeID
-            ' 31 bytes, indices 0 to 30, the same size as empty_route.
-            Dim info(30) As Byte
-            neighbor.Neigbors = info
             neighbor.Neigbors = GetNeighborsForNode(ControllerNodeID, True, True)
             ' The entry is stored before GetNeighborCount is called, so a count taken from
             ' RoutingInfo sees the new list.
